@@ -528,17 +528,17 @@ Public Class StoreToStoreRequisition
 
             dtblRequestList = _IndentBLL.GetStoreRequestsList(objDto, False)
             If dtblRequestList.Rows.Count > 0 Then
-                If dtblRequestList(0)("SRC_CLOSE") = "Y" Then
+                If dtblRequestList.Rows(0)("SRC_CLOSE") = "Y" Then
                     _genfun.RunScript(Me, "ShowError('Info','Request Closed ');", True)
                     OrderStatus = True
                 End If
-                cmbHospital.SelectedValue = dtblRequestList(0)("SRC_DESTMHCODE")
-                FillStore(dtblRequestList(0)("SRC_DESTMHCODE"))
+                cmbHospital.SelectedValue = dtblRequestList.Rows(0)("SRC_DESTMHCODE")
+                FillStore(dtblRequestList.Rows(0)("SRC_DESTMHCODE"))
 
-                cmbStore.SelectedValue = dtblRequestList(0)("StoreCode")
-                hdnReqDocId.Value = dtblRequestList(0)("SrNo")
-                div_lblDocId.InnerText = dtblRequestList(0)("SrNo")
-                hdnReqType.Value = dtblRequestList(0)("ReqType")
+                cmbStore.SelectedValue = dtblRequestList.Rows(0)("StoreCode")
+                hdnReqDocId.Value = dtblRequestList.Rows(0)("SrNo")
+                div_lblDocId.InnerText = dtblRequestList.Rows(0)("SrNo")
+                hdnReqType.Value = dtblRequestList.Rows(0)("ReqType")
                 If hdnReqType.Value = "P" Then
                     sel_ReqTyle.SelectedIndex = 0
                     _genfun.RunScript(Me, "$('#ClassReorder').attr('style', 'display:none');", False)
@@ -551,28 +551,28 @@ Public Class StoreToStoreRequisition
                     _genfun.RunScript(Me, "$('#ClassReorderFooter').attr('style', 'text-align:right;');", False)
                 End If
                 sel_ReqTyle.Disabled = True
-                div_lblsysdate.InnerText = _genfun.GetDateString(dtblRequestList(0)("ReqDate"), "dd/MM/yyyy hh:mm:ss tt")
-                hdnReqtBy.Value = dtblRequestList(0)("ReqUser")
-                div_lblReqUser.InnerText = dtblRequestList(0)("ReqUser")
-                hdnPriority.Value = dtblRequestList(0)("ReqPriprity")
+                div_lblsysdate.InnerText = _genfun.GetDateString(dtblRequestList.Rows(0)("ReqDate"), "dd/MM/yyyy hh:mm:ss tt")
+                hdnReqtBy.Value = dtblRequestList.Rows(0)("ReqUser")
+                div_lblReqUser.InnerText = dtblRequestList.Rows(0)("ReqUser")
+                hdnPriority.Value = dtblRequestList.Rows(0)("ReqPriprity")
                 If hdnPriority.Value = "H" Then
                     Sel_Priority.SelectedIndex = 1
                 Else
                     Sel_Priority.SelectedIndex = 0
                 End If
                 Sel_Priority.Disabled = True
-                hdnReqTo.Value = dtblRequestList(0)("ReqTo")
+                hdnReqTo.Value = dtblRequestList.Rows(0)("ReqTo")
                 If hdnReqTo.Value = "S" Then
                     div_reqFrom.InnerText = "Store"
-                    hdnStoreCode.Value = dtblRequestList(0)("StoreCode")
-                    hdnRequsetFrom.Value = dtblRequestList(0)("StoreDesc")
+                    hdnStoreCode.Value = dtblRequestList.Rows(0)("StoreCode")
+                    hdnRequsetFrom.Value = dtblRequestList.Rows(0)("StoreDesc")
                 Else
                     div_reqFrom.InnerText = "Pharmacy"
-                    hdnPharCode.Value = dtblRequestList(0)("PharmCode")
-                    hdnRequsetFrom.Value = dtblRequestList(0)("PharmDesc")
+                    hdnPharCode.Value = dtblRequestList.Rows(0)("PharmCode")
+                    hdnRequsetFrom.Value = dtblRequestList.Rows(0)("PharmDesc")
                 End If
-                hdnEdtDbSerialNo.Value = dtblRequestList(0)("StoreReqSlno")
-                cmbStore.SelectedValue = dtblRequestList(0)("StoreCode")
+                hdnEdtDbSerialNo.Value = dtblRequestList.Rows(0)("StoreReqSlno")
+                cmbStore.SelectedValue = dtblRequestList.Rows(0)("StoreCode")
             End If
             objDto.StoreRqtTo = hdnReqTo.Value
             objDto.StoreCode = hdnStoreCode.Value

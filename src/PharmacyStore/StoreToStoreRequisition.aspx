@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="StoreToStoreRequisition.aspx.vb"
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="StoreToStoreRequisition.aspx.vb"
     Inherits="StoreToStoreRequisition" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
