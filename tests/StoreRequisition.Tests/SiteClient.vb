@@ -29,7 +29,7 @@ Public Class SiteClient
         Dim lstData As New List(Of KeyValuePair(Of String, String))(Fields)
         If bEventTarget Then
             lstData.RemoveAll(Function(kv) kv.Key = "__EVENTTARGET")
-            lstData.Add(New KeyValuePair(Of String, String)("__EVENTTARGET", Name(strButton)))
+            lstData.Add(New KeyValuePair(Of String, String)("__EVENTTARGET", If(Names(strButton).Count = 0, strButton, Name(strButton))))
         ElseIf strButton IsNot Nothing Then
             Dim strName As String = Name(strButton)
             If Regex.IsMatch(Html, "<input[^>]*type=""image""[^>]*name=""" & Regex.Escape(strName) & """|<input[^>]*name=""" & Regex.Escape(strName) & """[^>]*type=""image""") Then
@@ -50,10 +50,20 @@ Public Class SiteClient
 
     ''' <summary>The full name of the one form field, or button, whose name is strName or ends in $strName.</summary>
     Public Function Name(ByVal strName As String) As String
-        Dim lstNames = Regex.Matches(Html, "name=""([^""]+)""").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).Distinct().
-            Where(Function(n) n = strName OrElse n.EndsWith("$" & strName)).ToList()
+        Dim lstNames = Names(strName)
         Assert.True(lstNames.Count = 1, "expected one field " & strName & ", found " & lstNames.Count)
         Return lstNames(0)
+    End Function
+
+    ''' <summary>The full names of the fields or buttons whose name is strName or ends in $strName, in page order.</summary>
+    Public Function Names(ByVal strName As String) As List(Of String)
+        Return Regex.Matches(Html, "name=""([^""]+)""").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).Distinct().
+            Where(Function(n) n = strName OrElse n.EndsWith("$" & strName)).ToList()
+    End Function
+
+    ''' <summary>The values of the fields whose name ends in $strName, in page order: a column of the grid.</summary>
+    Public Function Values(ByVal strName As String) As List(Of String)
+        Return Names(strName).Where(Function(n) Fields.ContainsKey(n)).Select(Function(n) Fields(n)).ToList()
     End Function
 
     Default Public Property Field(ByVal strName As String) As String
