@@ -16,6 +16,7 @@ install() {
   command -v mono >/dev/null && [[ -e /usr/lib/mono/4.5/System.Web.Extensions.dll ]] || missing+=(mono-complete)
   command -v fastcgi-mono-server4 >/dev/null || missing+=(mono-fastcgi-server4)
   command -v nginx >/dev/null || missing+=(nginx-light)
+  command -v npm >/dev/null || missing+=(npm)
   command -v pg_ctlcluster >/dev/null && ls /usr/lib/postgresql/*/bin/postgres >/dev/null 2>&1 || missing+=(postgresql)
   if ((${#missing[@]})); then
     apt-get update -qq
@@ -76,7 +77,18 @@ CONF
   curl -s -o /dev/null --max-time 300 "$url" || true
 }
 
+scripts() {
+  (cd "$root" && npm install --no-audit --no-fund --loglevel=error)
+  local ui=$root/node_modules/jquery-ui-dist
+  mkdir -p "$root/src/jquery" "$root/src/jqueryui/css/cupertino"
+  cp "$root/node_modules/jquery/dist/jquery.min.js" "$root/src/jquery/jquery.1.11.min.js"
+  cp "$ui/jquery-ui.min.js" "$root/src/jqueryui/jquery-ui-1.10.0.custom.js"
+  cp "$ui/jquery-ui.min.css" "$root/src/jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css"
+  cp -r "$ui/images" "$root/src/jqueryui/css/cupertino/"
+}
+
 install
+scripts
 dotnet build "$root/src/App.vbproj" -nologo -v q
 database
 start_site

@@ -101,7 +101,7 @@ Public Class StoreToStoreRequisition
         Catch exp As Exception
             Dim objGenFun As New GenFunction
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & exp.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, exp, "", "")
-            objGenFun.RunScript(Me, "ShowError('Error','Failed to update data !'", True)
+            objGenFun.RunScript(Me, "ShowError('Error','Failed to update data !')", True)
             Return Nothing
         End Try
     End Function
@@ -144,7 +144,7 @@ Public Class StoreToStoreRequisition
         Catch exp As Exception
             Dim objGenFun As New GenFunction
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & exp.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, exp, "", "")
-            objGenFun.RunScript(Me, "ShowError('Error','Failed to update data !'", True)
+            objGenFun.RunScript(Me, "ShowError('Error','Failed to update data !')", True)
             Return False
         End Try
     End Function
@@ -235,7 +235,7 @@ Public Class StoreToStoreRequisition
         Catch exp As Exception
             Dim objGenFun As New GenFunction
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & exp.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, exp, "", "")
-            objGenFun.RunScript(Me, "ShowError('Error','Failed to load hospital !'", True)
+            objGenFun.RunScript(Me, "ShowError('Error','Failed to load hospital !')", True)
         End Try
     End Sub
     Private Sub FillStore(ByVal HoCode As String)
@@ -256,7 +256,7 @@ Public Class StoreToStoreRequisition
         Catch exp As Exception
             Dim objGenFun As New GenFunction
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & exp.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, exp, "", "")
-            objGenFun.RunScript(Me, "ShowError('Error','Failed to load hospital !'", True)
+            objGenFun.RunScript(Me, "ShowError('Error','Failed to load hospital !')", True)
         End Try
 
     End Sub
@@ -486,12 +486,12 @@ Public Class StoreToStoreRequisition
         If hdnReqType.Value = "P" Then
             sel_ReqTyle.SelectedIndex = 0
             objGenFun.RunScript(Me, "$('#ClassReorder').attr('style', 'display:none');", False)
-            objGenFun.RunScript(Me, "$('#ClassReorderItem').attr('style', 'display:none');", False)
+            objGenFun.RunScript(Me, "$('[id=ClassReorderItem]').attr('style', 'display:none');", False)
             objGenFun.RunScript(Me, "$('#ClassReorderFooter').attr('style', 'display:none');", False)
         Else
             sel_ReqTyle.SelectedIndex = 1
             objGenFun.RunScript(Me, "$('#ClassReorder').attr('style', 'text-align:right;');", False)
-            objGenFun.RunScript(Me, "$('#ClassReorderItem').attr('style', 'text-align:right;');", False)
+            objGenFun.RunScript(Me, "$('[id=ClassReorderItem]').attr('style', 'text-align:right;');", False)
             objGenFun.RunScript(Me, "$('#ClassReorderFooter').attr('style', 'text-align:right;');", False)
         End If
         objGenFun.RunScript(Me, "$('#RptrStoreRequestTable_txt_MedList').focus();", False)
@@ -542,12 +542,12 @@ Public Class StoreToStoreRequisition
                 If hdnReqType.Value = "P" Then
                     sel_ReqTyle.SelectedIndex = 0
                     _genfun.RunScript(Me, "$('#ClassReorder').attr('style', 'display:none');", False)
-                    _genfun.RunScript(Me, "$('#ClassReorderItem').attr('style', 'display:none');", False)
+                    _genfun.RunScript(Me, "$('[id=ClassReorderItem]').attr('style', 'display:none');", False)
                     _genfun.RunScript(Me, "$('#ClassReorderFooter').attr('style', 'display:none');", False)
                 Else
                     sel_ReqTyle.SelectedIndex = 1
                     _genfun.RunScript(Me, "$('#ClassReorder').attr('style', 'text-align:right;');", False)
-                    _genfun.RunScript(Me, "$('#ClassReorderItem').attr('style', 'text-align:right;');", False)
+                    _genfun.RunScript(Me, "$('[id=ClassReorderItem]').attr('style', 'text-align:right;');", False)
                     _genfun.RunScript(Me, "$('#ClassReorderFooter').attr('style', 'text-align:right;');", False)
                 End If
                 sel_ReqTyle.Disabled = True

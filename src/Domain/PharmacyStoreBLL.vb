@@ -53,5 +53,19 @@ Namespace Cylaza.Mediware.CAS.Domain
                 "FROM item_stock k JOIN item i ON i.it_code = k.it_code JOIN item_category c ON c.mc_code = i.mc_code " &
                 "WHERE k.st_code = @p0 AND k.itn_qoh <= k.itn_reminlvl ORDER BY i.it_desc", strStoreCode)
         End Function
+
+        ''' <summary>For the search as you type: with strType C the categories, else the items of the category strCatCode
+        ''' (all where empty), whose name or alias holds strTerm; columns as the search list reads them.</summary>
+        Public Function GetItemSearchList(ByVal strType As String, ByVal strTerm As String, ByVal strCatCode As String, ByVal strStoreCode As String) As DataTable
+            If strType = "C" Then
+                Return DataAccess.GetDataTable("SELECT mc_desc AS label, mc_desc AS value, mc_code AS code FROM item_category WHERE mc_desc ILIKE @p0 ORDER BY mc_desc",
+                                               "%" & strTerm & "%")
+            End If
+            Return DataAccess.GetDataTable("SELECT i.it_desc || ' (' || i.it_alias || ')' AS label, i.it_desc AS value, i.it_code AS code, i.it_alias AS alias, " &
+                "i.it_uom AS uom, coalesce(k.itn_qoh, 0) AS qoh, i.mc_code AS catcode, c.mc_desc AS catname " &
+                "FROM item i JOIN item_category c ON c.mc_code = i.mc_code LEFT JOIN item_stock k ON k.it_code = i.it_code AND k.st_code = @p2 " &
+                "WHERE (i.it_desc ILIKE @p0 OR i.it_alias ILIKE @p0) AND (@p1 = '' OR i.mc_code = @p1) ORDER BY i.it_desc LIMIT 20",
+                "%" & strTerm & "%", strCatCode, strStoreCode)
+        End Function
     End Class
 End Namespace

@@ -170,7 +170,25 @@
                     <div id="div_RequisitionTable" runat="server" visible="true" style="width:100%;box-sizing:border-box;">
                         <asp:Repeater ID="RptrStoreRequestTable" runat="server">
                             <HeaderTemplate>
-                                
+                                <table id="tblStoreRequest" style="width: 100%;">
+                                    <thead>
+                                        <tr>
+                                            <th>#</th>
+                                            <th>Category</th>
+                                            <th>Alias</th>
+                                            <th>Item</th>
+                                            <th>Qty</th>
+                                            <th>P.Qty</th>
+                                            <th>QOH</th>
+                                            <th>UOM</th>
+                                            <th style="display: none;">Reorder Level</th>
+                                            <th id="ClassReorder">Reorder Qty</th>
+                                            <th>Remarks</th>
+                                            <th></th>
+                                            <th></th>
+                                        </tr>
+                                    </thead>
+                                    <tbody>
                             </HeaderTemplate>
                             <ItemTemplate>
                       
@@ -315,7 +333,21 @@
                     <div id="div_PreviousReqListing" runat="server" visible="false" style="width: 100%;box-sizing:border-box;height:100%;">
                         <asp:Repeater ID="RptrStoreReqHistory" runat="server">
                             <HeaderTemplate>
-                               
+                                <table id="tblStoreReqHistory" style="width: 100%;">
+                                    <tr>
+                                        <th>#</th>
+                                        <th style="display: none;">Serial No</th>
+                                        <th>Doc #</th>
+                                        <th>Date</th>
+                                        <th>Requested By</th>
+                                        <th>Request To</th>
+                                        <th>Priority</th>
+                                        <th>Status</th>
+                                        <th style="display: none;">To</th>
+                                        <th></th>
+                                        <th></th>
+                                        <th></th>
+                                    </tr>
                             </HeaderTemplate>
                             <ItemTemplate>
                                 <tr>

@@ -42,6 +42,11 @@ Public Class SiteClient
         Load(_client.PostAsync(Url, New FormUrlEncodedContent(lstData)).Result)
     End Sub
 
+    ''' <summary>What a GET of the path answers, as text.</summary>
+    Public Function GetText(ByVal strPath As String) As String
+        Return _client.GetStringAsync(BaseUrl & strPath).Result
+    End Function
+
     ''' <summary>A page method of the page, with its JSON body; returns the JSON answer.</summary>
     Public Function CallMethod(ByVal strMethod As String, ByVal strJson As String) As String
         Dim objContent As New StringContent(strJson, System.Text.Encoding.UTF8, "application/json")
