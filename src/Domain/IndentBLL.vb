@@ -2,8 +2,10 @@ Namespace Cylaza.Mediware.CAS.Domain
     Public Class IndentBLL
         Private Const REQUEST_COLUMNS As String = "SELECT r.src_slno AS StoreReqSlno, r.src_code AS SrNo, r.src_date AS ReqDate, r.src_reqby AS ReqUser, " &
             "r.src_reqto AS ReqTo, coalesce(s.psc_desc, '') AS StoreDesc, coalesce(p.psc_desc, '') AS PharmDesc, coalesce(r.src_phcode, '') AS PharmCode, " &
-            "r.src_priority AS ReqPriprity, r.src_cancel AS ReqCancel, r.src_close, r.src_destmhcode, coalesce(r.src_tostcode, '') AS StoreCode, r.src_type AS ReqType " &
-            "FROM store_req r LEFT JOIN store s ON s.st_code = r.src_tostcode LEFT JOIN store p ON p.st_code = r.src_phcode "
+            "r.src_priority AS ReqPriprity, r.src_cancel AS ReqCancel, r.src_close, r.src_destmhcode, coalesce(r.src_tostcode, '') AS StoreCode, r.src_type AS ReqType, " &
+            "f.psc_desc AS FromStoreDesc, h.mhc_desc AS ToHospitalDesc " &
+            "FROM store_req r LEFT JOIN store s ON s.st_code = r.src_tostcode LEFT JOIN store p ON p.st_code = r.src_phcode " &
+            "JOIN store f ON f.st_code = r.src_stcode JOIN hospital h ON h.mh_code = r.src_destmhcode "
         Private Const INSERT_ITEM As String = "INSERT INTO store_req_item (src_slno, srn_order, it_code, srn_qty, srn_qoh, srn_reolevel, srn_reoqty, srn_remark) " &
             "SELECT @p0, coalesce(max(srn_order), 0) + 1, @p1, @p2, @p3, @p4, @p5, @p6 FROM store_req_item WHERE src_slno = @p0"
 

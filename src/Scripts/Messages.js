@@ -10,15 +10,15 @@ function ShowError(type, message) {
     });
 }
 
-// Asks the user; on Yes, clicks the button whose id is in MsgButtonId.
-function UserMsgBox(message, title) {
+// Asks the user; on Yes, clicks the button whose id is in MsgButtonId; on No, calls onNo where given.
+function UserMsgBox(message, title, onNo) {
     $(function () {
         $('#MsgToUserText').text(message);
         $('#div_userMsg').dialog({
             title: title, modal: true, resizable: false,
             buttons: {
                 Yes: function () { $(this).dialog('close'); $('#' + MsgButtonId).click(); },
-                No: function () { $(this).dialog('close'); }
+                No: function () { $(this).dialog('close'); if (onNo) { onNo(); } }
             }
         });
     });

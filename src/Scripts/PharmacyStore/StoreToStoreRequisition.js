@@ -29,6 +29,9 @@ function ChagePageView() {
     $('#btnPendingSearch').click();
 }
 
+// The id of the element that caused the last partial postback.
+var lastPostBack = '';
+
 // Runs when the page opens and after each partial postback, which renders the grid anew.
 function pageLoad(sender, args) {
     InitSmartSearch();
@@ -37,10 +40,29 @@ function pageLoad(sender, args) {
         disableReqFromList();
     }
     if (!args.get_isPartialLoad()) {
+        Sys.WebForms.PageRequestManager.getInstance().add_beginRequest(function (prm, request) {
+            lastPostBack = request.get_postBackElement().id;
+        });
         CallPageMethod('GetPendingReceipt', { storeCode: StoreCounter }, function (data) {
             if (data.find('Count').text() !== '0') {
                 ShowError('Warning', 'Receipts of this store wait to be marked');
             }
         });
+    } else if ($('#hdnActionState').val() === 'Print') {
+        // After a save the server asks for the print with hdnActionState; Yes goes back through MsgButton.
+        if (lastPostBack === 'SaveButton') {
+            UserMsgBox('Do you want to print ?', 'Print', function () { $('#hdnActionState').val(''); });
+        } else if (lastPostBack === MsgButtonId) {
+            $('#hdnActionState').val('');
+        }
     }
 }
+
+// The listing's print icon and btnPrint show the print view of the requisition that data-code names, in a frame of
+// a dialog, without posting the page back; the view opens the browser's print dialog.
+$(document).on('click', '.imgStorePrint, #btnPrint', function (event) {
+    event.preventDefault();
+    $('<div><iframe style="width: 100%; height: 98%; border: 0;"></iframe></div>')
+        .dialog({ title: 'Print', modal: true, width: 820, height: 600, close: function () { $(this).dialog('destroy').remove(); } })
+        .find('iframe').attr('src', 'StoreRequisitionPrint.aspx?code=' + encodeURIComponent($(this).attr('data-code')));
+});
