@@ -31,9 +31,11 @@ stop_site() {
 }
 
 database() {
-  local cluster
   cluster=$(pg_lsclusters -h | head -n 1 | awk '{print $1" "$2}')
-  pg_ctlcluster $cluster start 2>/dev/null || true
+  if pg_lsclusters -h | head -n 1 | grep -q down; then
+    pg_ctlcluster $cluster start
+    started_db=1
+  fi
   su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
 DROP DATABASE IF EXISTS storereq WITH (FORCE);
 DROP ROLE IF EXISTS storereq;
@@ -98,5 +100,5 @@ if [[ $cmd == start ]]; then
   echo "Stop: kill \$(cat $run/nginx.pid) \$(cat $run/fcgi.pid)"
   exit 0
 fi
-trap stop_site EXIT
+trap 'stop_site; [[ -z ${started_db:-} ]] || pg_ctlcluster $cluster stop' EXIT
 SITE_URL="http://127.0.0.1:$port" dotnet test "$root/tests/StoreRequisition.Tests" -nologo
