@@ -184,6 +184,8 @@ Public Class StoreToStoreRequisition
                 Return False
             End If
         Catch ex As Exception
+            _genfun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            ShowMessage("Error on Cancelling Entry")
             Return False
         End Try
 
@@ -292,9 +294,11 @@ Public Class StoreToStoreRequisition
         Select Case e.CommandName
             Case "AddRow"
                 If hdnPageState.Value = "E" Then
+                    objStoreReqDto.StoreReqSlno = hdnEdtDbSerialNo.Value
                     If _IndentBLL.CheckForIntentAuthentication(objStoreReqDto) = False Then
                         objGenFun.RunScript(Me, "ShowError('Warning','Cannot Edit Entry, Check Authentication Status');", True)
                         objGenFun.RunScript(Me, "$('.btnHide').hide();", True)
+                        Exit Sub
                     End If
                 End If
                 If cmbStore.SelectedIndex <= 0 Then
@@ -636,6 +640,10 @@ Public Class StoreToStoreRequisition
                     _genfun.RunScript(Me, "ShowError('Error','Failed to save ');", True)
                 Else
                     If objSaveResult.ToString = "Q" Then Exit Sub
+                    If objSaveResult.ToString = "N" Then
+                        _genfun.RunScript(Me, "ShowError('Warning','Please add any item');", False)
+                        Exit Sub
+                    End If
                     btnPrint.Attributes.Add("data-code", objSaveResult.StoreReqSlno)
                     initializeRepeater()
                     LoadPageInitData()

@@ -22,7 +22,12 @@ Public Class EditCancelTests
     Public Sub ClosedOrSuppliedRequisitionOpensLocked()
         Dim objClosed = Steps.SavedRequisition("H01", "S01", "S02", "I001", "5")
         Dim objSupplied = Steps.SavedRequisition("H01", "S01", "S02", "I003", "2", "I006", "1")
+        Steps.FindPrevious(objClosed.Client, objClosed.Doc)
+        objClosed.Client.Post(objClosed.Client.Names("ListingimgEdit")(0))
         Db.Sql("UPDATE store_req SET src_close = 'Y' WHERE src_slno = @p0", objClosed.Slno)
+        Steps.AddLine(objClosed.Client, "I003", "2")
+        Assert.Contains("ShowError('Warning','Cannot Edit Entry, Check Authentication Status')", objClosed.Client.Html)
+        Assert.Equal({"I001"}, objClosed.Client.Values("hdnMedCode"))
         Db.Sql("UPDATE store_req_item SET srn_supqty = 1 WHERE src_slno = @p0 AND it_code = 'I006'", objSupplied.Slno)
         For Each objSaved In {objClosed, objSupplied}
             Dim objClient = objSaved.Client

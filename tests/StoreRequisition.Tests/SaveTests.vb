@@ -28,6 +28,9 @@ Public Class SaveTests
         objClient("txtReqQty") = "0"
         objClient.Post("SaveButton")
         Assert.Contains("ShowError('Warning','Qty Should be greater than Zero')", objClient.Html)
+        objClient.Post(objClient.Names("DietListingimgDelete")(0))
+        objClient.Post("SaveButton")
+        Assert.Contains("ShowError('Warning','Please add any item')", objClient.Html)
         Assert.Equal(0L, Db.Sql("SELECT count(*) FROM store_req WHERE src_code = @p0", strDoc))
     End Sub
 End Class
