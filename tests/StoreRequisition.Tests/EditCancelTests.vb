@@ -1,4 +1,4 @@
-''' <summary>J11 open and update a previous requisition; J12 cancel one.</summary>
+''' <summary>Open and update a previous requisition; cancel one.</summary>
 Public Class EditCancelTests
     <Fact>
     Public Sub UpdateStoresChangedAddedAndDeletedLines()

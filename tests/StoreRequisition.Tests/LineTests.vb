@@ -1,4 +1,4 @@
-''' <summary>J3 add, J4 edit, J5 delete and J6 clear a line of the grid.</summary>
+''' <summary>Add, edit, delete and clear a line of the grid.</summary>
 Public Class LineTests
     <Fact>
     Public Sub AddedLineCarriesWhatTheEntryRowHeld()

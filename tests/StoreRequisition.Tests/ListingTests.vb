@@ -1,4 +1,4 @@
-''' <summary>J8 view, J9 search and J10 clear the previous requisitions; J13 back to a new entry.</summary>
+''' <summary>View, search and clear the previous requisitions; back to a new entry.</summary>
 Public Class ListingTests
     <Fact>
     Public Sub ViewListsTheStoresRequisitionsOfYesterdayAndToday()

@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>J0 sign in, J1 open the page, J2 choose the hospital asked.</summary>
+''' <summary>Sign in, open the page, choose the hospital asked.</summary>
 Public Class OpenPageTests
     <Fact>
     Public Sub VisitorWithoutSessionIsSentToSignInAndBack()

@@ -1,4 +1,4 @@
-''' <summary>J17 the print view of a requisition.</summary>
+''' <summary>The print view of a requisition.</summary>
 Public Class PrintTests
     <Fact>
     Public Sub PrintViewShowsHeaderAndLinesWithoutDeletedOne()

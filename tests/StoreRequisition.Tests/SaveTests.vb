@@ -1,4 +1,4 @@
-''' <summary>J7 save a new requisition.</summary>
+''' <summary>Save a new requisition.</summary>
 Public Class SaveTests
     <Fact>
     Public Sub SavedRequisitionIsStoredAndPageTakesNextDocNumber()

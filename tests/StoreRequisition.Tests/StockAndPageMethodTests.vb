@@ -1,4 +1,4 @@
-''' <summary>J14 load the reorder lines of a Stock requisition; J15 and J16 the page methods.</summary>
+''' <summary>Load the reorder lines of a Stock requisition; the page methods.</summary>
 Public Class StockAndPageMethodTests
     <Fact>
     Public Sub StockLoadsItemsAtOrBelowReorderLevelAndSavesThem()
